@@ -799,7 +799,6 @@ Module mdlComm
         ' Example: "03*1" gives 03 A1 followed by ten FF bytes. Only the first 24 symbols are
         ' stored, and tmpB needs at least 12 entries.
         Dim array As Integer
-        Dim js As Byte
         Dim Work As Byte
         Dim buf As Byte
         Dim temp() As Byte
@@ -848,7 +847,6 @@ Module mdlComm
         ' Packs up to 8 digits into 4 bytes with no symbol mapping. S must not be Nothing, because
         ' GetBytes throws on it.
         Dim array As Integer
-        Dim js As Byte
         Dim Work As Byte
         Dim buf As Byte
         Dim temp() As Byte
@@ -884,7 +882,6 @@ Module mdlComm
     Public Sub TejyuntoB(ByRef tmpB() As Byte, ByVal s As String)
         ' Packs a notification sequence into 10 bytes (20 symbols) in the TeltoB format.
         Dim array As Integer
-        Dim js As Byte
         Dim Work As Byte
         Dim buf As Byte
         Dim temp() As Byte
@@ -930,7 +927,6 @@ Module mdlComm
     Public Sub CentorNumtoB(ByRef tmpB() As Byte, ByVal s As String)
         ' Uses the TeltoB format for a 12-byte center number.
         Dim array As Integer
-        Dim js As Byte
         Dim Work As Byte
         Dim buf As Byte
         Dim temp() As Byte
