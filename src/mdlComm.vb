@@ -278,40 +278,40 @@ Module mdlComm
         ' Reverses TeltoB. It reads up to 12 bytes, high nibble first, and stops at the first F
         ' nibble, so an FF byte or a trailing F ends the number. The result is "" when the first
         ' nibble is F. srcB needs 12 entries unless an end mark comes sooner.
-        Dim array As Integer
+        Dim cnt As Integer
         Dim js As Integer
         Dim cal As Byte
         Dim temp_str(23) As Byte 'ret(23+1)
         Dim ret() As Byte
 
         js = -1
-        array = 0
+        cnt = 0
         Do
-            cal = srcB(array) And &HF0
+            cal = srcB(cnt) And &HF0
             If &HF0 = cal Then
                 Exit Do
             Else
                 cal >>= 4
-                temp_str(array * 2) = ChgTelMark(cal)
-                js = array * 2
+                temp_str(cnt * 2) = ChgTelMark(cal)
+                js = cnt * 2
             End If
-            cal = srcB(array) And &HF
+            cal = srcB(cnt) And &HF
             If &HF = cal Then
                 Exit Do
             Else
-                temp_str(array * 2 + 1) = ChgTelMark(cal)
-                js = array * 2 + 1
+                temp_str(cnt * 2 + 1) = ChgTelMark(cal)
+                js = cnt * 2 + 1
             End If
-            array += 1
-        Loop While array <= (12 - 1)
+            cnt += 1
+        Loop While cnt <= (12 - 1)
 
         ' Js is the index of the last symbol written; -1 means nothing was decoded.
         If js = -1 Then
             Return ""
         Else
             ReDim ret(js)
-            For array = 0 To js
-                ret(array) = temp_str(array)
+            For cnt = 0 To js
+                ret(cnt) = temp_str(cnt)
             Next
             Return System.Text.Encoding.ASCII.GetString(ret)
         End If
@@ -798,7 +798,7 @@ Module mdlComm
         ' low four bits. An odd length ends with an F low nibble, and unused bytes are FF.
         ' Example: "03*1" gives 03 A1 followed by ten FF bytes. Only the first 24 symbols are
         ' stored, and tmpB needs at least 12 entries.
-        Dim array As Integer
+        Dim cnt As Integer
         Dim Work As Byte
         Dim buf As Byte
         Dim temp() As Byte
@@ -813,24 +813,24 @@ Module mdlComm
             s = ""
         End If
         temp = System.Text.Encoding.ASCII.GetBytes(s)
-        array = 0
+        cnt = 0
         Do
-            If array * 2 <= temp.Length - 1 Then
-                Work = temp(array * 2) And &HF
+            If cnt * 2 <= temp.Length - 1 Then
+                Work = temp(cnt * 2) And &HF
                 Work <<= 4
-                If (array * 2 + 1) <= temp.Length - 1 Then
-                    buf = temp(array * 2 + 1) And &HF
+                If (cnt * 2 + 1) <= temp.Length - 1 Then
+                    buf = temp(cnt * 2 + 1) And &HF
                 Else
                     buf = &HF
                 End If
                 Work = Work Or buf
-                tmpB(array) = Work
+                tmpB(cnt) = Work
             Else
-                tmpB(array) = &HFF
+                tmpB(cnt) = &HFF
             End If
 
-            array += 1
-        Loop While array <= 11
+            cnt += 1
+        Loop While cnt <= 11
 
     End Sub
 
@@ -846,29 +846,29 @@ Module mdlComm
     Public Sub TelHeadtoB(ByRef tmpB() As Byte, ByVal s As String)
         ' Packs up to 8 digits into 4 bytes with no symbol mapping. S must not be Nothing, because
         ' GetBytes throws on it.
-        Dim array As Integer
+        Dim cnt As Integer
         Dim Work As Byte
         Dim buf As Byte
         Dim temp() As Byte
 
         temp = System.Text.Encoding.ASCII.GetBytes(s)
-        array = 0
+        cnt = 0
         Do
-            If array * 2 <= temp.Length - 1 Then
-                Work = temp(array * 2) And &HF
+            If cnt * 2 <= temp.Length - 1 Then
+                Work = temp(cnt * 2) And &HF
                 Work <<= 4
-                If (array * 2 + 1) <= temp.Length - 1 Then
-                    buf = temp(array * 2 + 1) And &HF
+                If (cnt * 2 + 1) <= temp.Length - 1 Then
+                    buf = temp(cnt * 2 + 1) And &HF
                 Else
                     buf = &HF
                 End If
                 Work = Work Or buf
-                tmpB(array) = Work
+                tmpB(cnt) = Work
             Else
-                tmpB(array) = &HFF
+                tmpB(cnt) = &HFF
             End If
-            array += 1
-        Loop While array <= 3
+            cnt += 1
+        Loop While cnt <= 3
     End Sub
     ''*****************************************************************
     ''**
@@ -881,7 +881,7 @@ Module mdlComm
     ''*****************************************************************
     Public Sub TejyuntoB(ByRef tmpB() As Byte, ByVal s As String)
         ' Packs a notification sequence into 10 bytes (20 symbols) in the TeltoB format.
-        Dim array As Integer
+        Dim cnt As Integer
         Dim Work As Byte
         Dim buf As Byte
         Dim temp() As Byte
@@ -895,24 +895,24 @@ Module mdlComm
             s = ""
         End If
         temp = System.Text.Encoding.ASCII.GetBytes(s)
-        array = 0
+        cnt = 0
         Do
-            If array * 2 <= temp.Length - 1 Then
-                Work = temp(array * 2) And &HF
+            If cnt * 2 <= temp.Length - 1 Then
+                Work = temp(cnt * 2) And &HF
                 Work <<= 4
-                If (array * 2 + 1) <= temp.Length - 1 Then
-                    buf = temp(array * 2 + 1) And &HF
+                If (cnt * 2 + 1) <= temp.Length - 1 Then
+                    buf = temp(cnt * 2 + 1) And &HF
                 Else
                     buf = &HF
                 End If
                 Work = Work Or buf
-                tmpB(array) = Work
+                tmpB(cnt) = Work
             Else
-                tmpB(array) = &HFF
+                tmpB(cnt) = &HFF
             End If
 
-            array += 1
-        Loop While array <= 9
+            cnt += 1
+        Loop While cnt <= 9
     End Sub
 
     ''*****************************************************************
@@ -926,7 +926,7 @@ Module mdlComm
     ''*****************************************************************
     Public Sub CentorNumtoB(ByRef tmpB() As Byte, ByVal s As String)
         ' Uses the TeltoB format for a 12-byte center number.
-        Dim array As Integer
+        Dim cnt As Integer
         Dim Work As Byte
         Dim buf As Byte
         Dim temp() As Byte
@@ -939,23 +939,23 @@ Module mdlComm
             s = ""
         End If
         temp = System.Text.Encoding.ASCII.GetBytes(s)
-        array = 0
+        cnt = 0
         Do
-            If array * 2 <= temp.Length - 1 Then
-                Work = temp(array * 2) And &HF
+            If cnt * 2 <= temp.Length - 1 Then
+                Work = temp(cnt * 2) And &HF
                 Work <<= 4
-                If (array * 2 + 1) <= temp.Length - 1 Then
-                    buf = temp(array * 2 + 1) And &HF
+                If (cnt * 2 + 1) <= temp.Length - 1 Then
+                    buf = temp(cnt * 2 + 1) And &HF
                 Else
                     buf = &HF
                 End If
                 Work = Work Or buf
-                tmpB(array) = Work
+                tmpB(cnt) = Work
             Else
-                tmpB(array) = &HFF
+                tmpB(cnt) = &HFF
             End If
-            array += 1
-        Loop While array <= 11
+            cnt += 1
+        Loop While cnt <= 11
     End Sub
     ''*****************************************************************
     ''**
