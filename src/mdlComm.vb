@@ -488,7 +488,7 @@ Module mdlComm
         Dim chBuf As Byte
         Dim i As Integer
         Dim intCode As Integer
-        Dim intCode_2 As Integer
+        Dim intTime As Integer
 
         ' Bits 3, 5 and 6 of this byte are not decoded, because IntSettoEEP derives them from the
         ' numbers.
@@ -559,22 +559,22 @@ Module mdlComm
             ' 6-7, 8-9 and 10-11 fill lngChatTime(1) to (4) through (cnt + 1) \ 2.
             cnt += 1
             intCode += tmpEEPRD(4 + cnt)
-            intCode_2 = intCode * 10
+            intTime = intCode * 10
             ' The stored word is the time divided by 10. Example: 01 2C is 300 and is shown as
             ' 3000. 0000 and FFFF (655350) fall outside 700-600000 and keep the previous value.
-            If intCode_2 <= G_MAX_NUD And intCode_2 >= G_MIN_NUD Then
+            If intTime <= G_MAX_NUD And intTime >= G_MIN_NUD Then
                 'オーバーフロ対策or設定時間範囲内なら、formに表示
-                udtWL110A20NowCfg.lngChatTime((cnt + 1) \ 2) = intCode_2
+                udtWL110A20NowCfg.lngChatTime((cnt + 1) \ 2) = intTime
             End If
         Next
 
         intCode = tmpEEPRD(4 + 8) * 256
         intCode += tmpEEPRD(4 + 9)
-        intCode_2 = intCode * 10
+        intTime = intCode * 10
         ' Same encoding, with G_MAX_NUD_TEIFUKU (300000) as the upper limit.
-        If intCode_2 <= G_MAX_NUD_TEIFUKU And intCode_2 >= G_MIN_NUD Then
+        If intTime <= G_MAX_NUD_TEIFUKU And intTime >= G_MIN_NUD Then
             'オーバーフロ対策or設定時間範囲内なら、formに表示
-            udtWL110A20NowCfg.lngPowerCutTime = intCode_2
+            udtWL110A20NowCfg.lngPowerCutTime = intTime
         End If
 
         ' Each of bytes 14-25 maps one input or event to destinations 1-6, with destination i in
