@@ -50,7 +50,7 @@ Module mdlComm
     ''' Index 0 holds G_EEP_MAX_NUM, and the data fills indices 1-217, one index later than in
     ''' tmpEEPRD.
     ''' </summary>
-    Public tmpEEPWD(217) As Byte
+    Public tmpEEPWD(G_EEP_MAX_NUM) As Byte
     Public tmpEEPRNo As Byte
     Public tmpSyozaiti As String
     Public tmpSyozaiti_old As String
