@@ -1077,8 +1077,8 @@ Module mdlComm
             ' 1230. The high byte comes first: 60000 becomes EA 60. The high byte fits only while
             ' the time is below 655360, and G_MAX_NUD (600000) is below that.
             tmpI = udtWL110A20NowCfg.lngChatTime(i + 1) \ 10
-            tmpEEPWD((5 + i * 2)) = tmpI \ &H100
-            tmpEEPWD((5 + i * 2 + 1)) = tmpI Mod &H100
+            tmpEEPWD(5 + i * 2) = tmpI \ &H100
+            tmpEEPWD(5 + i * 2 + 1) = tmpI Mod &H100
 
 
         Next i
