@@ -24,7 +24,6 @@ Public Class mdlCommTest
         Next
     End Sub
 
-    ' J1
     <Fact>
     Public Sub CheckCommFindsChosenPort()
         Assert.True(G_CheckComm(3, New String() {"COM1", "COM3"}))
@@ -43,7 +42,6 @@ Public Class mdlCommTest
         Assert.False(G_CheckComm(5, strNames))
     End Sub
 
-    ' J2
     <Fact>
     Public Sub HexTextGoesBothWays()
         Dim bytU As Byte
@@ -71,7 +69,6 @@ Public Class mdlCommTest
         Assert.Equal(CByte(&H55), bytValue)
     End Sub
 
-    ' J3
     <Fact>
     Public Sub TelNumberPacksAndUnpacks()
         Dim tmpB(11) As Byte
@@ -111,7 +108,6 @@ Public Class mdlCommTest
         Assert.Equal("", BToTejyun(tmpTejyun))
     End Sub
 
-    ' J4
     <Fact>
     Public Sub ReadsUnitSettings()
         udtWL110A20NowCfg = New WL110A20Cfg
@@ -169,7 +165,6 @@ Public Class mdlCommTest
         Assert.Equal(700L, udtWL110A20NowCfg.lngChatTime(1))
     End Sub
 
-    ' J5
     <Fact>
     Public Sub WritesSettingsOneIndexLater()
         udtWL110A20NowCfg = New WL110A20Cfg
